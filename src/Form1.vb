@@ -2,11 +2,11 @@ Imports System.Threading
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
-Imports ICSharpCode.SharpZipLib.Checksums
+Imports ICSharpCode.SharpZipLib.Checksum
 
 Public Class Form1
 
-    Public Class IPAddressControl
+    Public Class IPTextBox
         Inherits TextBox
 
         Protected Overrides ReadOnly Property CreateParams() As CreateParams
