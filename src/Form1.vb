@@ -102,6 +102,7 @@ Public Class Form1
     End Sub
 
     Private Sub SaveIni()
+        Directory.CreateDirectory(Path.GetDirectoryName(MyWiFiAppSettingsFile))
         Dim sw As New StreamWriter(MyWiFiAppSettingsFile)
         sw.WriteLine(MySavePath)
         sw.WriteLine(IpTextBox1.Text)
@@ -164,8 +165,8 @@ Public Class Form1
                     fileName = System.Text.Encoding.UTF8.GetString(dataBytes)
                 ElseIf prefix = STREAM_PREFIX Then
                     Dim fileLength As Long = reader.ReadInt64()
-                    Dim basePath As String = Path.GetFullPath(MyAppPath)
-                    fileName = Path.GetFullPath(Path.Combine(MyAppPath, fileName))
+                    Dim basePath As String = Path.GetFullPath(MySavePath)
+                    fileName = Path.GetFullPath(Path.Combine(MySavePath, fileName))
                     If Not fileName.StartsWith(basePath, StringComparison.OrdinalIgnoreCase) Then
                         Throw New Exception("Invalid file name: " + fileName)
                     End If
