@@ -24,9 +24,10 @@ Friend Class Device
 
     ' Ends the device, then waits until the form has logged the lost connection.
     Public Sub Dispose() Implements IDisposable.Dispose
-        Dim hints As Integer = Text(form, "txtLogs").Split({Hint}, StringSplitOptions.None).Length
+        Dim hints As Func(Of Integer) = Function() Text(form, "txtLogs").Split({Hint}, StringSplitOptions.None).Length
+        Dim before As Integer = hints()
         If Not process.HasExited Then process.Kill()
         process.WaitForExit()
-        If Text(form, "lblStatus") = "Connected" Then WaitFor(Function() Text(form, "txtLogs").Split({Hint}, StringSplitOptions.None).Length > hints)
+        If Text(form, "lblStatus") = "Connected" Then WaitFor(Function() hints() > before)
     End Sub
 End Class

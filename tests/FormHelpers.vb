@@ -35,8 +35,9 @@ Friend Module FormHelpers
     Public Function NewFile(ByVal dir As String, ByVal name As String, ByVal size As Integer) As String
         Dim data(size - 1) As Byte
         Call New Random(size).NextBytes(data)
-        File.WriteAllBytes(Path.Combine(dir, name), data)
-        Return Path.Combine(dir, name)
+        Dim file As String = Path.Combine(dir, name)
+        IO.File.WriteAllBytes(file, data)
+        Return file
     End Function
 
     Public Function WaitFor(ByVal condition As Func(Of Boolean)) As Boolean
