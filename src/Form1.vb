@@ -55,6 +55,7 @@ Public Class Form1
         End If
         Dim files() As String = CType(e.Data.GetData(DataFormats.FileDrop), String())
         For Each FileName As String In files
+            btnSend2.Enabled = False
             fileToSend = FileName
             Dim SendThread As New Threading.Thread(AddressOf sendFile)
             SendThread.Name = "SendThread"
@@ -117,6 +118,7 @@ Public Class Form1
                 ip = IPAddress.Parse(IpTextBox1.Text)
             Catch ex As Exception
                 log(ex.Message)
+                Exit Sub
             End Try
 
             connectorRunning = True
@@ -165,7 +167,7 @@ Public Class Form1
                     fileName = System.Text.Encoding.UTF8.GetString(dataBytes)
                 ElseIf prefix = STREAM_PREFIX Then
                     Dim fileLength As Long = reader.ReadInt64()
-                    Dim basePath As String = Path.GetFullPath(MySavePath)
+                    Dim basePath As String = Path.GetFullPath(MySavePath).TrimEnd(Path.DirectorySeparatorChar) + Path.DirectorySeparatorChar
                     fileName = Path.GetFullPath(Path.Combine(MySavePath, fileName))
                     If Not fileName.StartsWith(basePath, StringComparison.OrdinalIgnoreCase) Then
                         Throw New Exception("Invalid file name: " + fileName)
@@ -176,6 +178,7 @@ Public Class Form1
                         Dim totalRead As Long = 0
                         While totalRead < fileLength
                             Dim count As Integer = stream.Read(buffer, 0, Math.Min(buffer.Length, CInt(fileLength - totalRead)))
+                            If count = 0 Then Throw New EndOfStreamException()
                             fileRaw.Write(buffer, 0, count)
                             checksum.Update(buffer, 0, count)
                             totalRead += count
@@ -192,6 +195,7 @@ Public Class Form1
             End While
         Catch exc As Exception
             log(exc.Message)
+            client.Close()
             SetStatus(False)
             connectorRunning = False
             log(vbNewLine + "Check You are on the WiFi to PC screen on your android app and you have entered the correct IP address from that screen above.")
@@ -263,7 +267,7 @@ Public Class Form1
         FolderBrowserDialog1.Description = "Select the path to the shared network or cloud folder containing SimplyPats Files to Import"
         FolderBrowserDialog1.ShowNewFolderButton = False
         FolderBrowserDialog1.RootFolder = System.Environment.SpecialFolder.MyComputer
-        FolderBrowserDialog1.ShowDialog()
+        If FolderBrowserDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         MySavePath = FolderBrowserDialog1.SelectedPath
         lblPath.Text = MySavePath
     End Sub

@@ -35,10 +35,11 @@ Public Class TransferTests
     End Sub
 
     <Theory>
-    <InlineData("bad.txt", 0, "Checksum does not match.")>
-    <InlineData("../x", 1, "Invalid file name: ")>
-    <InlineData("bad.txt", -5, "Unexpected value: -5")>
-    Public Sub ReceiveErrorsDisconnect(ByVal name As String, ByVal checksumOrPrefix As Integer, ByVal message As String)
+    <InlineData("bad.txt", 3, 0, "Checksum does not match.")>
+    <InlineData("../x", 3, 1, "Invalid file name: ")>
+    <InlineData("bad.txt", 3, -5, "Unexpected value: -5")>
+    <InlineData("cut.txt", 100, 0, "Attempted to read past the end of the stream.")>
+    Public Sub ReceiveErrorsDisconnect(ByVal name As String, ByVal length As Long, ByVal checksumOrPrefix As Integer, ByVal message As String)
         Dim saveDir As String = Path.Combine(NewDir(), "save")
         Directory.CreateDirectory(saveDir)
         WriteSettings(saveDir, "127.0.0.1")
@@ -55,12 +56,12 @@ Public Class TransferTests
                     writer.Write(checksumOrPrefix)
                 Else
                     writer.Write(-2)
-                    writer.Write(3L)
+                    writer.Write(length)
                     writer.Write(New Byte() {1, 2, 3})
                     writer.Write(CLng(checksumOrPrefix))
                 End If
-                Assert.True(WaitFor(Function() Text(form, "txtLogs").Contains(Hint)))
             End Using
+            Assert.True(WaitFor(Function() Text(form, "txtLogs").Contains(Hint)))
             Assert.Contains(message, Text(form, "txtLogs"))
             Assert.Equal("Disconnected", Text(form, "lblStatus"))
             Assert.Equal({saveDir}, Directory.GetFileSystemEntries(Path.GetDirectoryName(saveDir)))
