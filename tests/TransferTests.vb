@@ -48,7 +48,8 @@ Public Class TransferTests
         Using form = OpenForm()
             Click(form, "btnConnect2")
             Assert.True(WaitFor(Function() listener.Pending()))
-            Using client As TcpClient = listener.AcceptTcpClient(), writer As New BinaryWriter(client.GetStream())
+            ' Buffered, so that the frame goes out whole before the form closes the connection.
+            Using client As TcpClient = listener.AcceptTcpClient(), writer As New BinaryWriter(New BufferedStream(client.GetStream()))
                 listener.Stop()
                 writer.Write(name.Length)
                 writer.Write(System.Text.Encoding.UTF8.GetBytes(name))
