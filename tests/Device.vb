@@ -10,7 +10,7 @@ Friend Class Device
     Public Sub New(ByVal form As Form, ByVal ParamArray files() As String)
         Me.form = form
         Dim args As String = String.Join(" ", {"AndroidDevice.exe", SaveDir}.Concat(files).Select(Function(a) """" + a + """"))
-        process = Process.Start(New ProcessStartInfo("mono", args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory})
+        process = Process.Start(New ProcessStartInfo("mono", args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = Path.GetDirectoryName(GetType(Device).Assembly.Location)})
         AddHandler process.OutputDataReceived, Sub(s, e) If e.Data IsNot Nothing Then SyncLock lines : lines.Add(e.Data) : End SyncLock
         process.BeginOutputReadLine()
         Assert.True(WaitFor(Function() Printed("Listening on 127.0.0.1:21341")))
