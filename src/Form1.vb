@@ -11,9 +11,9 @@ Public Class Form1
 
         Protected Overrides ReadOnly Property CreateParams() As CreateParams
             Get
-                Dim cp__1 As CreateParams = MyBase.CreateParams
-                cp__1.ClassName = "SysIPAddress32"
-                Return cp__1
+                Dim cp As CreateParams = MyBase.CreateParams
+                cp.ClassName = "SysIPAddress32"
+                Return cp
             End Get
         End Property
 
