@@ -184,8 +184,8 @@ Public Class Form1
                             totalRead += count
                         End While
                     End Using
-                    Dim camputedChecksum As Long = reader.ReadInt64()
-                    If Not camputedChecksum = checksum.Value Then
+                    Dim computedChecksum As Long = reader.ReadInt64()
+                    If Not computedChecksum = checksum.Value Then
                         Throw New Exception("Checksum does not match.")
                     End If
                     log("File " + fileName + " received successfully.")
