@@ -204,7 +204,7 @@ Public Class Form1
     End Sub
     Private Sub btnSend2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSend2.Click
         openFileDialog1.FileName = ""
-        Dim dr As DialogResult = openFileDialog1.ShowDialog(CType(Me, IWin32Window))
+        Dim dr As DialogResult = openFileDialog1.ShowDialog(Me)
         If dr = DialogResult.OK Then
             btnSend2.Enabled = False
             fileToSend = openFileDialog1.FileName
