@@ -39,7 +39,6 @@ Public Class Form1
     Dim connectorRunning As Boolean
     Private ReadOnly port As Integer = 21341 'will always use this port - Have to make sure that the Android Device has the same port number
     Private ReadOnly STREAM_PREFIX As Integer = -2
-    Dim MyAppPath As String
     Dim MySavePath As String
     Dim MyWiFiAppSettingsFile As String
     Dim fileToSend As String
@@ -79,7 +78,6 @@ Public Class Form1
         Me.BackColor = Color.FromArgb(&HEF, &HEE, &HE9)  'Set the form background to grey
         SetStatus(False)
         Me.Text = "WIFI To SPSPatApp"
-        MyAppPath = Application.StartupPath + "\"
 
         MyWiFiAppSettingsFile = System.Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) + "\PELVATOR Systems\SimplyPats7\SimplyPats Wifi App Settings.txt"
         ReadIni()
